@@ -101,7 +101,7 @@ Public Class cachemain
             ' Cached files sit under their cache name with a .uxx extension.
             Dim cacheFile As String = utDir(0) & "Cache\" & cacheNames(indexLoc) & ".uxx"
             Dim newFile As String
-            Dim utFolder As String
+            Dim utFolder As String = ""
             Select Case fileExtens(indexLoc)
                 Case "ukx"
                     utFolder = "Animations\"
