@@ -1,0 +1,69 @@
+''' <summary>
+''' Runs the form as the program does, on a trial install in a temp folder. The tests share one class
+''' because they change the working folder that the form reads config.ini from.
+''' </summary>
+Public Class CacheTranslatorTests
+
+    Private Function makeInstall(ByVal cacheLines As String) As String
+        Dim utRoot As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName()) & "/"
+        For Each folder As String In New String() {"Cache", "Maps", "Music", "Textures"}
+            Directory.CreateDirectory(utRoot & folder)
+        Next
+        File.WriteAllText(utRoot & "Cache/cache.ini", "[Cache]" & vbCrLf & cacheLines)
+        Dim runDir As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+        Directory.CreateDirectory(runDir)
+        File.WriteAllText(Path.Combine(runDir, "config.ini"), utRoot & vbCrLf)
+        Environment.CurrentDirectory = runDir
+        Return utRoot
+    End Function
+
+    Private Function runForm() As String
+        Using form As New cachemain()
+            form.Show()
+            Return form.Controls("txtMain").Text
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub TranslateMovesEachCachedFileAndListsTheMaps()
+        Dim utRoot As String = makeInstall("A1=DM-One.ut2" & vbCrLf & "A2=CTF-Two.ut2" & vbCrLf & _
+            "A3=Skin.utx" & vbCrLf & "A4=Tune.ogg" & vbCrLf & "A5=Odd.xyz" & vbCrLf)
+        For indexLoc As Int32 = 1 To 5
+            File.WriteAllText(utRoot & "Cache/A" & indexLoc & ".uxx", "data" & indexLoc)
+        Next
+
+        Dim text As String = runForm()
+
+        Assert.Equal("CTF-Two" & vbNewLine & "DM-One" & vbNewLine, text)
+        Assert.Equal("data1", File.ReadAllText(utRoot & "Maps/DM-One.ut2"))
+        Assert.Equal("data2", File.ReadAllText(utRoot & "Maps/CTF-Two.ut2"))
+        Assert.Equal("data3", File.ReadAllText(utRoot & "Textures/Skin.utx"))
+        Assert.Equal("data4", File.ReadAllText(utRoot & "Music/Tune.ogg"))
+        Assert.Equal("data5", File.ReadAllText(utRoot & "Odd.xyz"))
+        Assert.Empty(Directory.GetFiles(utRoot & "Cache", "*.uxx"))
+        Assert.Equal(New String() {"[Cache]"}, File.ReadAllLines(utRoot & "Cache/cache.ini"))
+    End Sub
+
+    <Fact>
+    Public Sub HeaderOnlyCacheMovesNothing()
+        Dim utRoot As String = makeInstall("")
+        File.WriteAllText(utRoot & "Cache/A1.uxx", "data")
+
+        Assert.Equal("No Cache Files Found.", runForm())
+        Assert.True(File.Exists(utRoot & "Cache/A1.uxx"))
+        Assert.Empty(Directory.GetFiles(utRoot & "Maps"))
+    End Sub
+
+    <Fact>
+    Public Sub LoadingAndSavingRules()
+        Dim fileN As String = Path.GetTempFileName()
+        File.WriteAllLines(fileN, New String() {"rem one", "REM two", "[cache]", "first", "[CACHE]", "second"})
+        Assert.Equal(4, CInt(loadSize(fileN)))
+        Assert.Equal(New String() {"rem one", "REM two", "first", "second"}, loadFile(fileN))
+
+        Assert.Equal(0, CInt(saveFile(fileN, New String() {"x", "y"})))
+        Assert.Equal(New String() {"x", "y"}, File.ReadAllLines(fileN))
+        Dim badPath As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName(), "out.ini")
+        Assert.Equal(1, CInt(saveFile(badPath, New String() {"x"})))
+    End Sub
+End Class
