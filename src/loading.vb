@@ -1,7 +1,7 @@
 Module Loading
     ''' <summary>
-    ''' Counts lines that do not start with REM, in any case. A missing file is reported and counts
-    ''' as 0.
+    ''' Counts lines that are not blank and do not start with REM, in any case. A missing file is
+    ''' reported and counts as 0.
     ''' </summary>
     Function loadSize(ByRef fileN As String)
         Dim lineCount As Int32 = 0
@@ -10,13 +10,14 @@ Module Loading
             FileOpen(fileNum, fileN, OpenMode.Input)
             Do Until EOF(fileNum)
                 Dim tmpInput As String = LineInput(fileNum)
-                If tmpInput.Substring(0, 3).ToUpper <> "REM" Then
+                If tmpInput <> "" And Left(tmpInput, 3).ToUpper <> "REM" Then
                     lineCount += 1
                 End If
             Loop
-            FileClose(fileNum)
         Catch ex As Exception
             MessageBox.Show(ex.ToString())
+        Finally
+            FileClose(fileNum)
         End Try
         Return lineCount
     End Function
@@ -37,8 +38,9 @@ Module Loading
                     outSize = 0
                 End Try
                 input = LineInput(fNumber)
-                ' Header lines are dropped whatever their case, so callers get only entries.
-                If input.ToUpper <> "[CACHE]" Then
+                ' Header lines, whatever their case, and blank lines are dropped, so callers get only
+                ' entries.
+                If input.ToUpper <> "[CACHE]" And input <> "" Then
                     ReDim Preserve output(0 To outSize)
                     output(output.Length - 1) = input
                 End If

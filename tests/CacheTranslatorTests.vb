@@ -26,7 +26,8 @@ Public Class CacheTranslatorTests
 
     <Fact>
     Public Sub TranslateMovesEachCachedFileAndListsTheMaps()
-        Dim utRoot As String = makeInstall("A1=DM-One.ut2" & vbCrLf & "A2=CTF-Two.ut2" & vbCrLf & _
+        ' A blank line is no entry.
+        Dim utRoot As String = makeInstall(vbCrLf & "A1=DM-One.ut2" & vbCrLf & "A2=CTF-Two.ut2" & vbCrLf & _
             "A3=Skin.utx" & vbCrLf & "A4=Tune.ogg" & vbCrLf & "A5=Odd.xyz" & vbCrLf)
         For indexLoc As Int32 = 1 To 5
             File.WriteAllText(utRoot & "Cache/A" & indexLoc & ".uxx", "data" & indexLoc)
