@@ -136,9 +136,12 @@ Public Class cachemain
                 Kill(utDir(0) & "Cache\" & cacheNames(indexLoc) & ".uxx")
             Catch ex As Exception
                 MessageBox.Show(ex.ToString())
+                ' A failed entry is kept, so the cached file can still be found by its real name.
+                ReDim Preserve cacheIniW(0 To cacheIniW.Length)
+                cacheIniW(cacheIniW.Length - 1) = dataLoaded(indexLoc)
             End Try
         Next
-        ' The index is rewritten with only its header, which clears every entry.
+        ' The index is rewritten with its header and the failed entries, which clears the rest.
         cacheIniW(0) = "[Cache]"
         Dim cname As String = utDir(0) & "Cache\cache.ini"
         saveFile(cname, cacheIniW)

@@ -18,7 +18,13 @@ Public Class CacheTranslatorTests
     End Function
 
     Private Function runForm() As String
-        Using form As New cachemain()
+        Using form As New cachemain(), closer As New Timer()
+            ' Closes each message box the form shows, as a user pressing OK would.
+            AddHandler closer.Tick, Sub()
+                                        Dim openForms As FormCollection = Application.OpenForms
+                                        If openForms(openForms.Count - 1) IsNot form Then openForms(openForms.Count - 1).Close()
+                                    End Sub
+            closer.Start()
             form.Show()
             Return form.Controls("txtMain").Text
         End Using
@@ -26,9 +32,9 @@ Public Class CacheTranslatorTests
 
     <Fact>
     Public Sub TranslateMovesEachCachedFileAndListsTheMaps()
-        ' A blank line is no entry.
+        ' A blank line is no entry, and an entry whose cached file is missing stays in the index.
         Dim utRoot As String = makeInstall(vbCrLf & "A1=DM-One.ut2" & vbCrLf & "A2=CTF-Two.ut2" & vbCrLf & _
-            "A3=Skin.utx" & vbCrLf & "A4=Tune.ogg" & vbCrLf & "A5=Odd.xyz" & vbCrLf)
+            "A3=Skin.utx" & vbCrLf & "A4=Tune.ogg" & vbCrLf & "A5=Odd.xyz" & vbCrLf & "A6=Gone.utx" & vbCrLf)
         For indexLoc As Int32 = 1 To 5
             File.WriteAllText(utRoot & "Cache/A" & indexLoc & ".uxx", "data" & indexLoc)
         Next
@@ -42,7 +48,7 @@ Public Class CacheTranslatorTests
         Assert.Equal("data4", File.ReadAllText(utRoot & "Music/Tune.ogg"))
         Assert.Equal("data5", File.ReadAllText(utRoot & "Odd.xyz"))
         Assert.Empty(Directory.GetFiles(utRoot & "Cache", "*.uxx"))
-        Assert.Equal(New String() {"[Cache]"}, File.ReadAllLines(utRoot & "Cache/cache.ini"))
+        Assert.Equal(New String() {"[Cache]", "A6=Gone.utx"}, File.ReadAllLines(utRoot & "Cache/cache.ini"))
     End Sub
 
     <Fact>
