@@ -60,7 +60,9 @@ Public Class cachemain
                 configTrans()
             End If
         End If
-        saveFile(cfgFile, utDir)
+        If saveFile(cfgFile, utDir) <> 0 Then
+            System.Windows.Forms.MessageBox.Show("Could not save " & cfgFile)
+        End If
     End Sub
 
     Private Function loadData()
@@ -144,7 +146,9 @@ Public Class cachemain
         ' The index is rewritten with its header and the failed entries, which clears the rest.
         cacheIniW(0) = "[Cache]"
         Dim cname As String = utDir(0) & "Cache\cache.ini"
-        saveFile(cname, cacheIniW)
+        If saveFile(cname, cacheIniW) <> 0 Then
+            MessageBox.Show("Could not save " & cname)
+        End If
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
