@@ -23,7 +23,7 @@ Module Loading
     End Function
 
     Function loadFile(ByRef fileName As String)
-        Dim fNumber As String = FreeFile()
+        Dim fNumber As Int32 = FreeFile()
         Dim input As String
         Dim output() As String
         Dim outSize As Int32
