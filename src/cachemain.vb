@@ -81,7 +81,7 @@ Public Class cachemain
         For indexLoc As Int32 = 0 To allNames.Length - 1
             If allNames(indexLoc) <> "[Cache]" Then
                 Dim cacheLoc As Int32 = allNames(indexLoc).IndexOf("=")
-                Dim fileLoc As Int32 = allNames(indexLoc).Length - (cacheLoc + 1)
+                Dim fileSize As Int32 = allNames(indexLoc).Length - (cacheLoc + 1)
                 Dim fileExtLoc As Int32 = allNames(indexLoc).IndexOf(".")
                 Dim fileExtSize As Int32 = allNames(indexLoc).Length - (fileExtLoc + 1)
                 ReDim Preserve cacheNames(0 To indexLoc)
@@ -89,7 +89,7 @@ Public Class cachemain
                 ReDim Preserve fileExtens(0 To indexLoc)
                 ReDim Preserve outText(0 To indexLoc)
                 cacheNames(indexLoc) = allNames(indexLoc).Substring(0, cacheLoc)
-                fileNames(indexLoc) = allNames(indexLoc).Substring(cacheLoc + 1, fileLoc)
+                fileNames(indexLoc) = allNames(indexLoc).Substring(cacheLoc + 1, fileSize)
                 fileExtens(indexLoc) = allNames(indexLoc).Substring(fileExtLoc + 1, fileExtSize)
                 outText(indexLoc) = allNames(indexLoc).Substring(cacheLoc + 1, fileExtLoc - (cacheLoc + 1))
             End If
