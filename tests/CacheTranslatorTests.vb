@@ -65,12 +65,12 @@ Public Class CacheTranslatorTests
     Public Sub LoadingAndSavingRules()
         Dim fileN As String = Path.GetTempFileName()
         File.WriteAllLines(fileN, New String() {"rem one", "REM two", "[cache]", "first", "[CACHE]", "second"})
-        Assert.Equal(4, CInt(loadSize(fileN)))
+        Assert.Equal(4, loadSize(fileN))
         Assert.Equal(New String() {"rem one", "REM two", "first", "second"}, loadFile(fileN))
 
-        Assert.Equal(0, CInt(saveFile(fileN, New String() {"x", "y"})))
+        Assert.Equal(0, saveFile(fileN, New String() {"x", "y"}))
         Assert.Equal(New String() {"x", "y"}, File.ReadAllLines(fileN))
         Dim badPath As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName(), "out.ini")
-        Assert.Equal(1, CInt(saveFile(badPath, New String() {"x"})))
+        Assert.Equal(1, saveFile(badPath, New String() {"x"}))
     End Sub
 End Class
